@@ -710,10 +710,22 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Mono's grid misses the first row added to an empty bound table while it shows its new row,
+    ''' and later keeps stale rows. The new row is therefore hidden until the caller's rows are in.
+    ''' </summary>
+    Sub HideNewRowsUntilIdle(ByVal ParamArray grids() As DataGridView)
+        For Each dgv In grids
+            dgv.AllowUserToAddRows = False
+            BeginInvoke(Sub() dgv.AllowUserToAddRows = True)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Resets the model, the results, the description and the file path, so the next save needs
     ''' Save As.
     ''' </summary>
     Public Sub ClearAll()
+        HideNewRowsUntilIdle(dgvNodes, dgvMembers)
         dtNodes.Clear()
         dtMembers.Clear()
         dtOutput.Clear()
@@ -1292,6 +1304,7 @@ Public Class frmMain
         ' http://www.daniweb.com/software-development/windows-software/threads/307449/how-to-copy-data-from-excel-to-datagridview
         If e.Control AndAlso e.KeyCode = Keys.V Then
             Dim result As String = Clipboard.GetText()
+            If dtNodes.Rows.Count = 0 Then HideNewRowsUntilIdle(dgvNodes)
             ' result could contains several rows '\n' separated
             '[1]           [2]                [3]            [4]          [5]          [6]                [7]            '[8]          [9]
             '1 \t 3.448275862068966 \t 0.3494809664801955 \t 1 \t 1 \t 1 \t 25.86206896551724 \t 2.620207248601466 \t 0
@@ -1314,6 +1327,7 @@ Public Class frmMain
         ' http://www.daniweb.com/software-development/windows-software/threads/307449/how-to-copy-data-from-excel-to-datagridview
         If e.Control AndAlso e.KeyCode = Keys.V Then
             Dim result As String = Clipboard.GetText()
+            If dtMembers.Rows.Count = 0 Then HideNewRowsUntilIdle(dgvMembers)
             ' result could contains several rows '\n' separated
             '[1]           [2]                [3]            [4]          [5]          [6]                [7]            '[8]          [9]
             '1 \t 3.448275862068966 \t 0.3494809664801955 \t 1 \t 1 \t 1 \t 25.86206896551724 \t 2.620207248601466 \t 0
