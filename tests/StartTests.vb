@@ -6,8 +6,7 @@ Public Class StartTests
                    Assert.Equal({"Node #", "X Loc", "Y Loc", "DOF X", "DOF Y", "DOF Z", "QJL X", "QJL Y", "QJL Z"}, Headers(f.dgvNodes))
                    Assert.Equal({"Member #", "Start Node #", "End Node #", "A", "E", "I"}, Headers(f.dgvMembers))
                    Assert.Equal({"DOF#", "Displacement", "Force/Moment"}, Headers(f.dgvOutput))
-                   Assert.Equal("[Untitled]", f.ToolStripStatusLabel2.Text)
-                   Assert.StartsWith("PlenFrem is simple software", f.ToolStripStatusLabel1.Text)
+                   Assert.Matches("^\w+ is simple software to analyze 2D frames and trusses \[Untitled\]$", Ui.StatusAtStart)
                End Sub)
     End Sub
 

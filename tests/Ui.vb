@@ -38,12 +38,16 @@ Module Ui
         If failure IsNot Nothing Then failure.Throw()
     End Sub
 
+    ''' <summary>The status bar texts as the main window's Load left them.</summary>
+    Public StatusAtStart As String
+
     ''' <summary>The program's main window, shown once as the start-up shows it.</summary>
     Public Function Main() As Frame_Analysis.frmMain
         Dim f = Global.Frame_Analysis.My.MyProject.Forms.frmMain
         If Not f.Visible Then
             Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
             f.Show()
+            StatusAtStart = f.ToolStripStatusLabel1.Text & " " & f.ToolStripStatusLabel2.Text
         End If
         Application.DoEvents()
         Return f
@@ -57,7 +61,7 @@ Module Ui
 
     ''' <summary>
     ''' Runs act; each modal dialog it opens gets input typed into its text box, if given, and its
-    ''' button captioned button pressed. Returns the dialogs' captions and messages, one a line.
+    ''' button captioned button (or else its first) pressed. Returns the dialogs' captions and messages, one a line.
     ''' </summary>
     Public Function Answer(act As Action, Optional input As String = Nothing, Optional button As String = "OK") As String
         Dim seen As New Text.StringBuilder
@@ -66,13 +70,14 @@ Module Ui
                                For Each f As Form In Application.OpenForms
                                    If f.Modal And f.Visible Then
                                        Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       seen.AppendLine(f.Text & ": " & If(message Is Nothing, "", message.GetValue(f)))
-                                       For Each c In Controls(f)
-                                           If input IsNot Nothing AndAlso TypeOf c Is TextBox Then c.Text = input
-                                       Next
-                                       For Each c In Controls(f)
-                                           If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = button Then CType(c, Button).PerformClick() : Exit For
-                                       Next
+                                       seen.AppendLine(f.Text & ": " & If(message Is Nothing, "", message.GetValue(f)) & String.Concat(Controls(f).OfType(Of Label).Select(Function(c) " " & c.Text)))
+                                       ' The text box of an input box, or the empty file name box of a file dialog.
+                                       Dim box = Controls(f).FirstOrDefault(Function(c) c.GetType() Is GetType(TextBox) OrElse (c.GetType() Is GetType(ComboBox) AndAlso c.Text = ""))
+                                       If input IsNot Nothing Then box.Text = input
+                                       Dim buttons = Controls(f).OfType(Of Button)()
+                                       Dim press = If(buttons.FirstOrDefault(Function(c) c.Text.Replace("&", "") = button), buttons.First())
+                                       ' Pressed after this tick, so that a dialog it opens is answered by the next.
+                                       f.BeginInvoke(New MethodInvoker(AddressOf press.PerformClick))
                                        Exit For
                                    End If
                                Next
@@ -85,6 +90,34 @@ Module Ui
             t.Stop()
         End Try
         Return seen.ToString()
+    End Function
+
+    ''' <summary>Presses keys in a grid, as the user does with focus in it.</summary>
+    Public Sub Key(dgv As DataGridView, keys As Keys)
+        GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {New KeyEventArgs(keys)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Copies text and pastes it into a grid with Ctrl+V.</summary>
+    Public Sub Paste(dgv As DataGridView, text As String)
+        Clipboard.SetText(text)
+        Key(dgv, Keys.Control Or Keys.V)
+    End Sub
+
+    ''' <summary>One row of tab-separated values, as a spreadsheet copies it.</summary>
+    Public Function Tabbed(ParamArray values() As Object) As String
+        Return String.Join(vbTab, values)
+    End Function
+
+    ''' <summary>The table shown by the member forces window, the last window opened.</summary>
+    Public Function MemberForces() As DataTable
+        Dim f = Application.OpenForms(Application.OpenForms.Count - 1)
+        Return CType(Controls(f).OfType(Of DataGridView).Single().DataSource, DataTable)
+    End Function
+
+    ''' <summary>Force/Moment of the Result grid's row for a DOF.</summary>
+    Public Function Force(dof As Integer) As Double
+        Return Frame_Analysis.StruEngg.dtOutput.Rows(dof)("Force/Moment")
     End Function
 
     Private Iterator Function Controls(parent As Control) As IEnumerable(Of Control)
