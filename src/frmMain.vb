@@ -480,7 +480,7 @@ Public Class frmMain
                                                   Format(uel(3, 0), "N4"), Format(uel(4, 0), "N4"), Format(uel(5, 0), "N4"))
 
                 Application.DoEvents()
-                ' MaxMembers comes from the last solve, so the bar reaches 100 only when the
+                ' MaxMembers comes from the last solve or Open, so the bar reaches 100 only when the
                 ' member count has not changed since then.
                 pgbCalc.Value = ((i + 1) / MaxMembers) * 100
 
@@ -1163,6 +1163,9 @@ Public Class frmMain
                 Loop While Not line Is Nothing
 
                 sr.Close()
+                ' Member forces size their arrays from these, as after a solve.
+                MaxNodes = dtNodes.Rows.Count
+                MaxMembers = dtMembers.Rows.Count
 
                 FilePath = myOpenFileDialog.FileName
 
