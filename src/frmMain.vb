@@ -1048,6 +1048,9 @@ Public Class frmMain
         End With
 
         pixSave.BackColor = Color.LimeGreen
+        ' Mono draws the menu strip over the Type box and this indicator until they are raised.
+        GroupBox1.BringToFront()
+        pixSave.BringToFront()
     End Sub
 
     Private Sub mnuHelpAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpAbout.Click
