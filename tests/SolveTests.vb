@@ -43,7 +43,7 @@ Public Class SolveTests
                    Dim f = Ui.Main()
                    Ui.Click(f.Example1ToolStripMenuItem)
                    Ui.Click(f.mnuSolveFrame)
-                   For axis = 0 To 1
+                   For Each axis In {0, 1}
                        Dim loads = dtNodes.Rows.Cast(Of DataRow).Sum(Function(r) CDbl(r(6 + axis)))
                        Dim reactions = dtNodes.Rows.Cast(Of DataRow).Where(Function(r) r(3 + axis) <> 1).Sum(Function(r) Ui.Force(3 * r(0) - 2 + axis))
                        Assert.Equal(0, loads + reactions, 6)

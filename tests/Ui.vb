@@ -92,9 +92,14 @@ Module Ui
         Return seen.ToString()
     End Function
 
-    ''' <summary>Presses keys in a grid, as the user does with focus in it.</summary>
+    ''' <summary>Presses keys in a grid, as the user does with focus in it: a shortcut goes to
+    ''' the menus, other keys to the grid.</summary>
     Public Sub Key(dgv As DataGridView, keys As Keys)
-        GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {New KeyEventArgs(keys)})
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim msg As New Message With {.Msg = &H100, .HWnd = dgv.Handle}
+        If Not GetType(Control).GetMethod("ProcessCmdKey", flags).Invoke(dgv, {msg, keys}) Then
+            GetType(DataGridView).GetMethod("OnKeyDown", flags).Invoke(dgv, {New KeyEventArgs(keys)})
+        End If
         Application.DoEvents()
     End Sub
 
@@ -103,6 +108,15 @@ Module Ui
         Clipboard.SetText(text)
         Key(dgv, Keys.Control Or Keys.V)
     End Sub
+
+    ''' <summary>The colour that the screen shows at the middle of a control.</summary>
+    Public Function ScreenColor(c As Control) As Color
+        Application.DoEvents()
+        Using shot As New Bitmap(1, 1), g = Graphics.FromImage(shot)
+            g.CopyFromScreen(c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2)), Point.Empty, New Size(1, 1))
+            Return shot.GetPixel(0, 0)
+        End Using
+    End Function
 
     ''' <summary>One row of tab-separated values, as a spreadsheet copies it.</summary>
     Public Function Tabbed(ParamArray values() As Object) As String
