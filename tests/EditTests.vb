@@ -45,4 +45,70 @@ Public Class EditTests
                    Assert.Equal(-9.0, f.dgvNodes.Rows(2).Cells("QJL Z").Value)
                End Sub)
     End Sub
+
+    <Fact>
+    Sub AddUdlSplitsAFrameMemberAndIsRefusedForATruss()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Click(f.Example1ToolStripMenuItem)
+                   Ui.Answer(Sub() Ui.Click(f.mnuAddUdl), "3,0,-10")
+                   Dim members = dtMembers.Select("", "Member #")
+                   Assert.Equal(Enumerable.Range(4, 10).Prepend(2).Prepend(1), members.Select(Function(r) CInt(r("Member #"))))
+                   Assert.Equal({3, 5, 6, 7, 8, 9, 10, 11, 12, 13}, members.Skip(2).Select(Function(r) CInt(r("Start Node #"))))
+                   Dim newNodes = dtNodes.Select("[Node #] > 4")
+                   Assert.Equal(9, newNodes.Length)
+                   ' Member 3 runs from (6,5) to (7,2): length √10.
+                   Assert.All(newNodes, Sub(r) Assert.Equal(-10 * Math.Sqrt(10) / 9, r("QJL Y"), 9))
+                   Assert.Equal({6.9, 2.3}, {newNodes(8)("X Loc"), newNodes(8)("Y Loc")}.Select(Function(v) Math.Round(CDbl(v), 9)))
+                   Ui.Click(f.Example3TrussToolStripMenuItem)
+                   Assert.Contains("UDL is valid for frame only.", Ui.Answer(Sub() Ui.Click(f.mnuAddUdl)))
+                   Assert.Equal(5, dtMembers.Rows.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub BulkUpdateSetsMatchingMembersAndRejectsOtherGrids()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Click(f.Example1ToolStripMenuItem)
+                   Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "m,E,2e8,[Start Node #] > 1")
+                   Assert.Equal({20000000.0, 200000000.0, 200000000.0}, dtMembers.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("E"))))
+                   Assert.Contains("Invalid option.", Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "x,E,1,"))
+                   Assert.Contains("Bulk update error!", Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "m,E"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub FrameWizardBuildsAPortalFrameThatSolves()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Answer(Sub() Ui.Click(f.mnuFrameWizard), "3,5,5,4")
+                   Assert.Equal(20, dtNodes.Rows.Count)
+                   Dim members = dtMembers.Rows.Cast(Of DataRow).ToDictionary(Function(r) CInt(r("Member #")), Function(r) (CInt(r("Start Node #")), CInt(r("End Node #"))))
+                   Assert.Equal(28, members.Count)
+                   Assert.Equal(Enumerable.Range(1, 19).Except({5, 10, 15}), members.Keys.Where(Function(m) m < 20))
+                   Assert.Equal((2, 7), members(22))
+                   For Each dof In {"DOF X", "DOF Y", "DOF Z"}
+                       Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "n," & dof & ",0,[Y Loc] = 0")
+                   Next
+                   Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "n,QJL X,10,[Node #] = 5")
+                   Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuSolveFrame)))
+                   Assert.Equal(-10, {1, 6, 11, 16}.Sum(Function(n) Ui.Force(3 * n - 2)), 6)
+                   Assert.True(dtOutput.Rows(13)("Displacement") > 0)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub AutoSizeAndFontPresetsChangeTheGrids()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Click(f.mnuAutosize)
+                   Assert.All({f.dgvNodes, f.dgvMembers, f.dgvOutput}, Sub(g) Assert.Equal(DataGridViewAutoSizeColumnsMode.DisplayedCells, g.AutoSizeColumnsMode))
+                   Ui.Click(f.LargerToolStripMenuItem)
+                   Assert.All({f.dgvNodes, f.dgvMembers, f.dgvOutput}, Sub(g) Assert.Equal(New Font("Courier New", 11), g.DefaultCellStyle.Font))
+                   Assert.Equal(New Font("Courier New", 11), f.txtDesc.Font)
+                   Ui.Click(f.DefaultToolStripMenuItem)
+                   Assert.Equal(New Font("Microsoft Sans Serif", 9), f.dgvMembers.ColumnHeadersDefaultCellStyle.Font)
+               End Sub)
+    End Sub
 End Class

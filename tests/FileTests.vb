@@ -27,4 +27,51 @@ Public Class FileTests
                    Assert.Equal(solved, Table(Ui.MemberForces()))
                End Sub)
     End Sub
+
+    <Fact>
+    Sub SaveAsWritesTheCsvSaveRewritesItAndOpenReadsItBack()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Dim path = NewCsvPath()
+                   Ui.Click(f.Example3TrussToolStripMenuItem)
+                   Ui.Click(f.mnuSolveFrame)
+                   Assert.Contains("Please save file first!", Ui.Answer(Sub() Ui.Click(f.mnuFileSave)))
+                   Assert.Contains("You must specify a filename to save data.", Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), Nothing, "Cancel"))
+                   Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), path, "Save")
+                   Dim lines = IO.File.ReadAllLines(path).Where(Function(l) l <> "").ToArray()
+                   Assert.Equal({"desc,Example 3 truss", "type,truss", "node,1,0,0,0,0,1,0,0,0"}, lines.Take(3))
+                   Assert.Equal("member,5,3,4,0.01,200000000,0", lines(10))
+                   Assert.Equal(9, lines.Count(Function(l) l.StartsWith("output,")))
+                   f.txtDesc.Text = "Saved again"
+                   Assert.Equal(Color.Orange, f.pixSave.BackColor)
+                   Ui.Click(f.mnuFileSave)
+                   Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)
+                   Assert.Equal("desc,Saved again", IO.File.ReadAllLines(path)(0))
+                   Dim saved = {Table(dtNodes), Table(dtMembers), Table(dtOutput)}
+                   Ui.Click(f.Example1ToolStripMenuItem)
+                   Ui.Answer(Sub() Ui.Click(f.mnuFileOpen), path, "Open")
+                   Assert.Equal(saved, {Table(dtNodes), Table(dtMembers), Table(dtOutput)})
+                   Assert.Equal("Saved again" & vbCrLf, f.txtDesc.Text)
+                   Assert.True(f.rdbTruss.Checked)
+                   Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)
+                   Ui.Click(f.mnuFileSave)
+                   Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Sub NewClearsModelResultsDescriptionAndFileName()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), NewCsvPath(), "Save")
+                   Ui.Click(f.Example3TrussToolStripMenuItem)
+                   Ui.Click(f.mnuSolveFrame)
+                   Ui.Click(f.mnuFileNew)
+                   Assert.Equal({0, 0, 0}, {dtNodes.Rows.Count, dtMembers.Rows.Count, dtOutput.Rows.Count})
+                   Assert.Equal("", f.txtDesc.Text)
+                   Assert.True(f.rdbFrame.Checked)
+                   Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)
+                   Assert.Contains("Please save file first!", Ui.Answer(Sub() Ui.Click(f.mnuFileSave)))
+               End Sub)
+    End Sub
 End Class

@@ -73,7 +73,7 @@ Module Ui
                                        seen.AppendLine(f.Text & ": " & If(message Is Nothing, "", message.GetValue(f)) & String.Concat(Controls(f).OfType(Of Label).Select(Function(c) " " & c.Text)))
                                        ' The text box of an input box, or the empty file name box of a file dialog.
                                        Dim box = Controls(f).FirstOrDefault(Function(c) c.GetType() Is GetType(TextBox) OrElse (c.GetType() Is GetType(ComboBox) AndAlso c.Text = ""))
-                                       If input IsNot Nothing Then box.Text = input
+                                       If input IsNot Nothing AndAlso box IsNot Nothing Then box.Text = input
                                        Dim buttons = Controls(f).OfType(Of Button)()
                                        Dim press = If(buttons.FirstOrDefault(Function(c) c.Text.Replace("&", "") = button), buttons.First())
                                        ' Pressed after this tick, so that a dialog it opens is answered by the next.
