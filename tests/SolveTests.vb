@@ -34,6 +34,13 @@ Public Class SolveTests
                    Ui.Click(f.mnuMemberForces)
                    Dim m = Ui.MemberForces().Rows(0)
                    Assert.Equal({0.0, 10.0, 20.0, 0.0, -10.0, 0.0}, {m("Fxi kN"), m("Fyi kN"), m("Mzi kNm"), m("Fxj kN"), m("Fyj kN"), m("Mzj kNm")}.Select(Function(v) CDbl(v)))
+                   ' The same cantilever standing upright, with P = +10 in X, goes through the rotation to global axes.
+                   Ui.Click(f.mnuFileNew)
+                   Ui.Paste(f.dgvNodes, Ui.Tabbed(1, 0, 0, 0, 0, 0, 0, 0, 0) & vbCrLf & Ui.Tabbed(2, 0, 2, 1, 1, 1, 10, 0, 0))
+                   Ui.Paste(f.dgvMembers, Ui.Tabbed(1, 1, 2, 0.01, "2e8", "1e-4"))
+                   Ui.Click(f.mnuSolveFrame)
+                   Assert.Equal(10 * 2 ^ 3 / (3 * 20000.0), dtOutput.Rows(4)("Displacement"), 9)
+                   Assert.Equal(-10 * 2 ^ 2 / (2 * 20000.0), dtOutput.Rows(6)("Displacement"), 9)
                End Sub)
     End Sub
 
