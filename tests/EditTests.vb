@@ -21,13 +21,13 @@ Public Class EditTests
                    Type(f.dgvNodes, 3, "X Loc", "8")
                    Assert.Equal(8.0, dtNodes.Rows(3)("X Loc"))
                    Assert.Equal(Color.Orange.ToArgb(), Ui.ScreenColor(f.pixSave).ToArgb())
-                   Dim before = String.Join(";", dtNodes.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
+                   Dim before = Ui.Table(dtNodes)
                    Assert.Contains("Possibly invalid data", Ui.Answer(Sub() Type(f.dgvNodes, 2, "Y Loc", "abc")))
                    f.dgvNodes.CancelEdit()
                    Assert.Contains("Possibly invalid data", Ui.Answer(Sub() Type(f.dgvNodes, 2, "Node #", "1")))
                    f.dgvNodes.CancelEdit()
                    Application.DoEvents()
-                   Assert.Equal(before, String.Join(";", dtNodes.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray))))
+                   Assert.Equal(before, Ui.Table(dtNodes))
                End Sub)
     End Sub
 

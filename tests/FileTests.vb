@@ -6,10 +6,6 @@ Public Class FileTests
         Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".csv")
     End Function
 
-    Private Function Table(dt As DataTable) As String
-        Return String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
-    End Function
-
     <Fact>
     Sub OpenedResultsGiveTheSameMemberForcesWithoutSolving()
         Ui.Run(Sub()
@@ -18,13 +14,13 @@ Public Class FileTests
                    Ui.Click(f.Example2ToolStripMenuItem)
                    Ui.Click(f.mnuSolveFrame)
                    Ui.Click(f.mnuMemberForces)
-                   Dim solved = Table(Ui.MemberForces())
+                   Dim solved = Ui.Table(Ui.MemberForces())
                    Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), path, "Save")
                    Ui.Click(f.Example3TrussToolStripMenuItem)
                    Ui.Click(f.mnuSolveFrame)
                    Ui.Answer(Sub() Ui.Click(f.mnuFileOpen), path, "Open")
                    Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuMemberForces)))
-                   Assert.Equal(solved, Table(Ui.MemberForces()))
+                   Assert.Equal(solved, Ui.Table(Ui.MemberForces()))
                End Sub)
     End Sub
 
@@ -47,10 +43,10 @@ Public Class FileTests
                    Ui.Click(f.mnuFileSave)
                    Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)
                    Assert.Equal("desc,Saved again", IO.File.ReadAllLines(path)(0))
-                   Dim saved = {Table(dtNodes), Table(dtMembers), Table(dtOutput)}
+                   Dim saved = {Ui.Table(dtNodes), Ui.Table(dtMembers), Ui.Table(dtOutput)}
                    Ui.Click(f.Example1ToolStripMenuItem)
                    Ui.Answer(Sub() Ui.Click(f.mnuFileOpen), path, "Open")
-                   Assert.Equal(saved, {Table(dtNodes), Table(dtMembers), Table(dtOutput)})
+                   Assert.Equal(saved, {Ui.Table(dtNodes), Ui.Table(dtMembers), Ui.Table(dtOutput)})
                    Assert.Equal("Saved again" & vbCrLf, f.txtDesc.Text)
                    Assert.True(f.rdbTruss.Checked)
                    Assert.Equal(Color.LimeGreen, f.pixSave.BackColor)

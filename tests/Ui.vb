@@ -61,7 +61,8 @@ Module Ui
 
     ''' <summary>
     ''' Runs act; each modal dialog it opens gets input typed into its text box, if given, and its
-    ''' button captioned button (or else its first) pressed. Returns the dialogs' captions and messages, one a line.
+    ''' button captioned button (or else its first) pressed. Returns the dialogs' captions and
+    ''' messages, one a line.
     ''' </summary>
     Public Function Answer(act As Action, Optional input As String = Nothing, Optional button As String = "OK") As String
         Dim seen As New Text.StringBuilder
@@ -127,6 +128,11 @@ Module Ui
     Public Function MemberForces() As DataTable
         Dim f = Application.OpenForms(Application.OpenForms.Count - 1)
         Return CType(Controls(f).OfType(Of DataGridView).Single().DataSource, DataTable)
+    End Function
+
+    ''' <summary>A table's rows as text, to compare whole tables.</summary>
+    Public Function Table(dt As DataTable) As String
+        Return String.Join(";", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)))
     End Function
 
     ''' <summary>Force/Moment of the Result grid's row for a DOF.</summary>
