@@ -71,8 +71,9 @@ Public Class EditTests
         Ui.Run(Sub()
                    Dim f = Ui.Main()
                    Ui.Click(f.Example1ToolStripMenuItem)
-                   Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "m,E,2e8,[Start Node #] > 1")
-                   Assert.Equal({20000000.0, 200000000.0, 200000000.0}, dtMembers.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("E"))))
+                   ' The user guide's example: an empty filter selects every member.
+                   Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "m,E,2e8,")
+                   Assert.Equal({200000000.0, 200000000.0, 200000000.0}, dtMembers.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("E"))))
                    Assert.Contains("Invalid option.", Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "x,E,1,"))
                    Assert.Contains("Bulk update error!", Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "m,E"))
                End Sub)
