@@ -93,6 +93,8 @@ Public Class EditTests
                        Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "n," & dof & ",0,[Y Loc] = 0")
                    Next
                    Ui.Answer(Sub() Ui.Click(f.mnuBulkUpdate), "n,QJL X,10,[Node #] = 5")
+                   ' The wizard keeps the Type box as it was.
+                   f.rdbFrame.PerformClick()
                    Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuSolveFrame)))
                    Assert.Equal(-10, {1, 6, 11, 16}.Sum(Function(n) Ui.Force(3 * n - 2)), 6)
                    Assert.True(dtOutput.Rows(13)("Displacement") > 0)
