@@ -721,6 +721,34 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Mono's grid ends the program when the user enters its new row: it adds a second row to the
+    ''' bound table before the first, still without its key, is in. Entering the new row therefore
+    ''' adds the table row here (dgv.Tag), numbered after the highest and with the defaults, and
+    ''' hides the new row until that row is typed into. As the grid's own new row, it is dropped
+    ''' when another row is entered or the grid is left (row -1) before its location is typed.
+    ''' </summary>
+    Sub EnterRow(ByVal dgv As DataGridView, ByVal e As DataGridViewCellEventArgs, ByVal defaults As DataGridViewRowEventHandler)
+        Dim dt As DataTable = dgv.DataSource
+        Dim added As DataRow = If(dt.Select().Contains(dgv.Tag) AndAlso dgv.Tag.IsNull(1) AndAlso dgv.Tag.IsNull(2), dgv.Tag, Nothing)
+        Dim gridRow = Function() dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) r.DataBoundItem IsNot Nothing AndAlso r.DataBoundItem.Row Is added)
+        If e.RowIndex >= 0 AndAlso e.RowIndex = dgv.NewRowIndex Then
+            dgv.AllowUserToAddRows = False
+            If added Is Nothing Then
+                added = dt.Rows.Add(GetDataGridViewMaxColumnValue(dgv, dt.Columns(0).ColumnName) + 1)
+                dgv.Tag = added
+                defaults(dgv, New DataGridViewRowEventArgs(gridRow()))
+            End If
+            dgv.CurrentCell = gridRow().Cells(e.ColumnIndex)
+        ElseIf added IsNot Nothing AndAlso Not dgv.IsCurrentCellInEditMode AndAlso (e.RowIndex < 0 OrElse dgv.Rows(e.RowIndex).DataBoundItem.Row IsNot added) Then
+            ' Hidden, the new row cannot take the current cell from the dropped row.
+            dgv.Tag = Nothing
+            dgv.AllowUserToAddRows = False
+            added.Delete()
+            dgv.AllowUserToAddRows = True
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Resets the model, the results, the description and the file path, so the next save needs
     ''' Save As.
     ''' </summary>
@@ -1299,6 +1327,21 @@ Public Class frmMain
             .Cells("E").Value = 1
             .Cells("I").Value = 1
         End With
+    End Sub
+
+    Private Sub dgvNodesOrMembers_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgvNodes.CellEnter, dgvMembers.CellEnter
+        EnterRow(sender, e, If(sender Is dgvNodes, New DataGridViewRowEventHandler(AddressOf dgvNodes_DefaultValuesNeeded), AddressOf dgvMembers_DefaultValuesNeeded))
+    End Sub
+
+    Private Sub dgvNodesOrMembers_Leave(sender As Object, e As EventArgs) Handles dgvNodes.Leave, dgvMembers.Leave
+        EnterRow(sender, New DataGridViewCellEventArgs(-1, -1), Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Typing into the row that EnterRow added shows the new row again, as the grid does.
+    ''' </summary>
+    Private Sub dgvNodesOrMembers_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles dgvNodes.CellBeginEdit, dgvMembers.CellBeginEdit
+        sender.AllowUserToAddRows = True
     End Sub
 
     Private Sub dgvNodes_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvNodes.CellContentClick

@@ -31,6 +31,44 @@ Public Class EditTests
                End Sub)
     End Sub
 
+    ''' <summary>Enters the grid's new row as a click does, types the cells, then moves to the first row.</summary>
+    Private Sub TypeNewRow(dgv As DataGridView, ParamArray cells() As (Column As String, Text As String))
+        dgv.CurrentCell = dgv.Rows(dgv.NewRowIndex).Cells(cells(0).Column)
+        Dim row = dgv.CurrentCell.RowIndex
+        For Each c In cells
+            dgv.CurrentCell = dgv.Rows(row).Cells(c.Column)
+            dgv.BeginEdit(True)
+            dgv.EditingControl.Text = c.Text
+            dgv.EndEdit()
+        Next
+        dgv.CurrentCell = dgv.Rows(0).Cells(0)
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Sub RowsTypedIntoTheNewRowAreNumberedGetDefaultsAndSolve()
+        Ui.Run(Sub()
+                   Dim f = Ui.Main()
+                   Ui.Click(f.mnuFileNew)
+                   ' A cantilever: node 2 at L = 2 carries P = -10 in Y; E·I = 1 by default.
+                   TypeNewRow(f.dgvNodes, ("X Loc", "0"), ("Y Loc", "0"), ("DOF X", "0"), ("DOF Y", "0"), ("DOF Z", "0"))
+                   TypeNewRow(f.dgvNodes, ("X Loc", "2"), ("Y Loc", "0"), ("QJL Y", "-10"))
+                   TypeNewRow(f.dgvMembers, ("Start Node #", "1"), ("End Node #", "2"))
+                   Assert.Equal("1,0,0,0,0,0,0,0,0;2,2,0,1,1,1,0,-10,0", Ui.Table(dtNodes))
+                   Assert.Equal("1,1,2,1,1,1", Ui.Table(dtMembers))
+                   ' Down on the last row enters the new row, and Up leaves it untyped: no row stays.
+                   f.dgvNodes.CurrentCell = f.dgvNodes.Rows(1).Cells(0)
+                   Ui.Key(f.dgvNodes, Keys.Down)
+                   Assert.Equal(3, dtNodes.Rows.Count)
+                   Ui.Key(f.dgvNodes, Keys.Up)
+                   Assert.Equal(2, dtNodes.Rows.Count)
+                   f.rdbFrame.PerformClick()
+                   Ui.Click(f.mnuSolveFrame)
+                   Assert.Equal(-10 * 2 ^ 3 / 3, dtOutput.Rows(5)("Displacement"), 9)
+                   Assert.Equal(-10 * 2 ^ 2 / 2, dtOutput.Rows(6)("Displacement"), 9)
+               End Sub)
+    End Sub
+
     <Fact>
     Sub PasteAddsRowsAndF9CopiesTheCellAbove()
         Ui.Run(Sub()
