@@ -730,7 +730,7 @@ Public Class frmMain
     Sub EnterRow(ByVal dgv As DataGridView, ByVal e As DataGridViewCellEventArgs, ByVal defaults As DataGridViewRowEventHandler)
         Dim dt As DataTable = dgv.DataSource
         Dim added As DataRow = If(dt.Select().Contains(dgv.Tag) AndAlso dgv.Tag.IsNull(1) AndAlso dgv.Tag.IsNull(2), dgv.Tag, Nothing)
-        Dim gridRow = Function() dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) r.DataBoundItem IsNot Nothing AndAlso r.DataBoundItem.Row Is added)
+        Dim gridRow = Function() dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) r.DataBoundItem.Row Is added)
         If e.RowIndex >= 0 AndAlso e.RowIndex = dgv.NewRowIndex Then
             dgv.AllowUserToAddRows = False
             If added Is Nothing Then
@@ -741,10 +741,9 @@ Public Class frmMain
             dgv.CurrentCell = gridRow().Cells(e.ColumnIndex)
         ElseIf added IsNot Nothing AndAlso Not dgv.IsCurrentCellInEditMode AndAlso (e.RowIndex < 0 OrElse dgv.Rows(e.RowIndex).DataBoundItem.Row IsNot added) Then
             ' Hidden, the new row cannot take the current cell from the dropped row.
+            HideNewRowsUntilIdle(dgv)
             dgv.Tag = Nothing
-            dgv.AllowUserToAddRows = False
             added.Delete()
-            dgv.AllowUserToAddRows = True
         End If
     End Sub
 

@@ -2,11 +2,12 @@ Imports Frame_Analysis.StruEngg
 
 ''' <summary>Hand entry in the grids and the Edit menu.</summary>
 Public Class EditTests
-    Private Sub Type(dgv As DataGridView, row As Integer, column As String, text As String)
+    Private Sub Type(dgv As DataGridView, row As Integer, column As String, text As String, Optional leave As Boolean = True)
         dgv.CurrentCell = dgv.Rows(row).Cells(column)
         dgv.BeginEdit(True)
         dgv.EditingControl.Text = text
         dgv.EndEdit()
+        If Not leave Then Return
         ' Leaving the row commits it to the table, as the user's next click does.
         dgv.CurrentCell = dgv.Rows(If(row = 0, 1, 0)).Cells(column)
         Application.DoEvents()
@@ -36,10 +37,7 @@ Public Class EditTests
         dgv.CurrentCell = dgv.Rows(dgv.NewRowIndex).Cells(cells(0).Column)
         Dim row = dgv.CurrentCell.RowIndex
         For Each c In cells
-            dgv.CurrentCell = dgv.Rows(row).Cells(c.Column)
-            dgv.BeginEdit(True)
-            dgv.EditingControl.Text = c.Text
-            dgv.EndEdit()
+            Type(dgv, row, c.Column, c.Text, leave:=False)
         Next
         dgv.CurrentCell = dgv.Rows(0).Cells(0)
         Application.DoEvents()
