@@ -210,9 +210,9 @@ Module MathsCalc
                     frmMain.pgbCalc.Value = 40 + ((p * 20) / (NoOfUnknowns - 2))
                 End If
             Next p ' this completes the GAUSS ELIMINATION 
-            ' Only the last diagonal term is tested, and against exact zero. When it is zero,
-            ' Result comes back all zeros.
-            If karray(NoOfUnknowns - 1, NoOfMatrix - 1) = 0 Then
+            ' Every diagonal term is tested, against exact zero: a zero pivot with no nonzero
+            ' entry below it is left in place. When one is zero, Result comes back all zeros.
+            If Enumerable.Range(0, NoOfUnknowns).Any(Function(k) karray(k, k) = 0) Then
                 MessageBox.Show("No solution exists!", "SolveLinearEquations", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 ' if the last row consist all zero than No solution 

@@ -352,7 +352,7 @@ Public Class frmMain
     ''' <summary>
     ''' Shows the end forces and end displacements of each member in a separate window, using the
     ''' displacements from the last solve. That solve must have been a frame solve, with three DOFs
-    ''' per node. dgvOutput must also be unfiltered, so that grid row i holds DOF i.
+    ''' per node. Row i of dtOutput holds DOF i.
     ''' </summary>
     Public Sub CalculateMemberForcesFrame()
         Try
@@ -411,11 +411,12 @@ Public Class frmMain
                 .Icon = ConvertBitmapToIcon(My.Resources.log)
             End With
 
-            ' U(i) holds the displacement of DOF i, filled row by row from the output grid.
-            Dim U(0 To 3 * MaxNodes, 0 To 0) As Double
+            ' U(i) holds the displacement of DOF i, filled row by row from the output table, whose
+            ' rows stay in DOF order however the grid is sorted or filtered.
+            Dim U(0 To dtOutput.Rows.Count - 1, 0 To 0) As Double
 
-            For i = 0 To dgvOutput.Rows.Count - 1
-                U(i, 0) = dgvOutput.Rows(i).Cells("Displacement").Value
+            For i = 0 To dtOutput.Rows.Count - 1
+                U(i, 0) = dtOutput.Rows(i)("Displacement")
             Next
 
             pgbCalc.Value = 0
@@ -480,9 +481,7 @@ Public Class frmMain
                                                   Format(uel(3, 0), "N4"), Format(uel(4, 0), "N4"), Format(uel(5, 0), "N4"))
 
                 Application.DoEvents()
-                ' MaxMembers comes from the last solve or Open, so the bar reaches 100 only when the
-                ' member count has not changed since then.
-                pgbCalc.Value = ((i + 1) / MaxMembers) * 100
+                pgbCalc.Value = ((i + 1) / (dgvMembers.Rows.Count - 1)) * 100
 
             Next
 
@@ -549,10 +548,10 @@ Public Class frmMain
             End With
 
 
-            Dim U(0 To 2 * MaxNodes, 0 To 0) As Double
+            Dim U(0 To dtOutput.Rows.Count - 1, 0 To 0) As Double
 
-            For i = 0 To dgvOutput.Rows.Count - 1
-                U(i, 0) = dgvOutput.Rows(i).Cells("Displacement").Value
+            For i = 0 To dtOutput.Rows.Count - 1
+                U(i, 0) = dtOutput.Rows(i)("Displacement")
             Next
 
             pgbCalc.Value = 0
@@ -619,7 +618,7 @@ Public Class frmMain
                 myDataTable.Rows.Add(MemNo, NSt, NEn, Format(ux, "N3"))
 
                 Application.DoEvents()
-                pgbCalc.Value = ((i + 1) / MaxMembers) * 100
+                pgbCalc.Value = ((i + 1) / (dgvMembers.Rows.Count - 1)) * 100
             Next
 
             'find any open form and then close it
@@ -682,12 +681,13 @@ Public Class frmMain
                 sb.AppendLine()
             Next
 
-            For j = 0 To dgvOutput.Rows.Count - 1
+            ' From the table, so that a sorted or filtered Result grid still saves every DOF in order.
+            For j = 0 To dtOutput.Rows.Count - 1
 
                 sb.Append("output,")
                 For i = 0 To 2
                     If i > 0 Then sb.Append(",")
-                    sb.Append(dgvOutput.Rows(j).Cells(i).Value)
+                    sb.Append(dtOutput.Rows(j)(i))
                 Next
                 sb.AppendLine()
             Next
@@ -1193,9 +1193,6 @@ Public Class frmMain
                 Loop While Not line Is Nothing
 
                 sr.Close()
-                ' Member forces size their arrays from these, as after a solve.
-                MaxNodes = dtNodes.Rows.Count
-                MaxMembers = dtMembers.Rows.Count
 
                 FilePath = myOpenFileDialog.FileName
 
@@ -1263,9 +1260,9 @@ Public Class frmMain
 
     Private Sub mnuSolveFrame_Click(sender As Object, e As EventArgs) Handles mnuSolveFrame.Click
 
-        ' RowCount includes the blank new row, so a value below 2 in the nodes grid means no node
-        ' has been entered.
-        If dgvNodes.RowCount < 2 Or dgvMembers.RowCount < 1 Then
+        ' RowCount includes the blank new row, so a value below 2 means no node or no member has
+        ' been entered.
+        If dgvNodes.RowCount < 2 Or dgvMembers.RowCount < 2 Then
             MessageBox.Show("Please enter nodes and members details." & vbNewLine &
                             "Load a valid input file or populate data via Help - Examples menu.", "No data", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 

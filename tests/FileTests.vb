@@ -15,12 +15,25 @@ Public Class FileTests
                    Ui.Click(f.mnuSolveFrame)
                    Ui.Click(f.mnuMemberForces)
                    Dim solved = Ui.Table(Ui.MemberForces())
-                   Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), path, "Save")
-                   Ui.Click(f.Example3TrussToolStripMenuItem)
-                   Ui.Click(f.mnuSolveFrame)
+                   ' The Result grid sorted, as a click on its header does, in the file and after Open.
+                   f.dgvOutput.Sort(f.dgvOutput.Columns("Displacement"), ComponentModel.ListSortDirection.Ascending)
+                   Try
+                       Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), path, "Save")
+                       Ui.Click(f.Example3TrussToolStripMenuItem)
+                       Ui.Click(f.mnuSolveFrame)
+                       Ui.Answer(Sub() Ui.Click(f.mnuFileOpen), path, "Open")
+                       Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuMemberForces)))
+                       Assert.Equal(solved, Ui.Table(Ui.MemberForces()))
+                   Finally
+                       dtOutput.DefaultView.Sort = ""
+                   End Try
+                   ' Results saved after the last member and node were deleted.
+                   dtMembers.Rows.Find(10).Delete()
+                   dtNodes.Rows.Find(9).Delete()
+                   Ui.Click(f.mnuFileSave)
                    Ui.Answer(Sub() Ui.Click(f.mnuFileOpen), path, "Open")
                    Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuMemberForces)))
-                   Assert.Equal(solved, Ui.Table(Ui.MemberForces()))
+                   Assert.Equal(solved.Substring(0, solved.LastIndexOf(";")), Ui.Table(Ui.MemberForces()))
                End Sub)
     End Sub
 
@@ -31,6 +44,8 @@ Public Class FileTests
                    Dim path = NewCsvPath()
                    Ui.Click(f.Example3TrussToolStripMenuItem)
                    Ui.Click(f.mnuSolveFrame)
+                   ' Saved while the Result grid shows only the support reactions.
+                   Ui.Click(f.SupportReactionsToolStripMenuItem)
                    Assert.Contains("Please save file first!", Ui.Answer(Sub() Ui.Click(f.mnuFileSave)))
                    Assert.Contains("You must specify a filename to save data.", Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), Nothing, "Cancel"))
                    Ui.Answer(Sub() Ui.Click(f.mnuFileSaveAs), path, "Save")

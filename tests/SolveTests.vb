@@ -34,6 +34,10 @@ Public Class SolveTests
                    Ui.Click(f.mnuMemberForces)
                    Dim m = Ui.MemberForces().Rows(0)
                    Assert.Equal({0.0, 10.0, 20.0, 0.0, -10.0, 0.0}, {m("Fxi kN"), m("Fyi kN"), m("Mzi kNm"), m("Fxj kN"), m("Fyj kN"), m("Mzj kNm")}.Select(Function(v) CDbl(v)))
+                   ' A member entered after the solve still gets its row.
+                   Ui.Paste(f.dgvMembers, Ui.Tabbed(2, 2, 1, 0.01, "2e8", "1e-4"))
+                   Assert.Equal("", Ui.Answer(Sub() Ui.Click(f.mnuMemberForces)))
+                   Assert.Equal(2, Ui.MemberForces().Rows.Count)
                    ' The same cantilever standing upright, with P = +10 in X, goes through the rotation to global axes.
                    Ui.Click(f.mnuFileNew)
                    Ui.Paste(f.dgvNodes, Ui.Tabbed(1, 0, 0, 0, 0, 0, 0, 0, 0) & vbCrLf & Ui.Tabbed(2, 0, 2, 1, 1, 1, 10, 0, 0))
@@ -41,6 +45,12 @@ Public Class SolveTests
                    Ui.Click(f.mnuSolveFrame)
                    Assert.Equal(10 * 2 ^ 3 / (3 * 20000.0), dtOutput.Rows(4)("Displacement"), 9)
                    Assert.Equal(-10 * 2 ^ 2 / (2 * 20000.0), dtOutput.Rows(6)("Displacement"), 9)
+                   ' A free node 2 that no member joins has no stiffness, and its zero pivots come before the last.
+                   Ui.Click(f.mnuFileNew)
+                   Ui.Paste(f.dgvNodes, Ui.Tabbed(1, 0, 0, 0, 0, 0, 0, 0, 0) & vbCrLf & Ui.Tabbed(2, 5, 5, 1, 1, 1, 0, 0, 0) & vbCrLf & Ui.Tabbed(3, 2, 0, 1, 1, 1, 0, -10, 0))
+                   Ui.Paste(f.dgvMembers, Ui.Tabbed(1, 1, 3, 0.01, "2e8", "1e-4"))
+                   Assert.Contains("No solution exists!", Ui.Answer(Sub() Ui.Click(f.mnuSolveFrame)))
+                   Assert.DoesNotContain(dtOutput.Rows.Cast(Of DataRow), Function(r) Double.IsNaN(r("Displacement")))
                End Sub)
     End Sub
 
@@ -77,6 +87,8 @@ Public Class SolveTests
         Ui.Run(Sub()
                    Dim f = Ui.Main()
                    Ui.Click(f.mnuFileNew)
+                   Assert.Contains("No data", Ui.Answer(Sub() Ui.Click(f.mnuSolveFrame)))
+                   Ui.Paste(f.dgvNodes, Ui.Tabbed(1, 0, 0, 0, 0, 0, 0, 0, 0) & vbCrLf & Ui.Tabbed(2, 2, 0, 1, 1, 1, 0, -10, 0))
                    Assert.Contains("No data", Ui.Answer(Sub() Ui.Click(f.mnuSolveFrame)))
                    Assert.Contains("Please solve structure first.", Ui.Answer(Sub() Ui.Click(f.mnuMemberForces)))
                End Sub)
