@@ -109,13 +109,15 @@ Public Class frmDraw
                 If (gDrawing(i, vStartingPointIndex) > vMaxX) Or (gDrawing(i, vEndingPointIndex) > vMaxX) Then vMaxX = Math.Max(gDrawing(i, vStartingPointIndex), gDrawing(i, vEndingPointIndex))
                 If (gDrawing(i, vStartingPointIndex + 1) > vMaxY) Or (gDrawing(i, vEndingPointIndex + 1) > vMaxY) Then vMaxY = Math.Max(gDrawing(i, vStartingPointIndex + 1), gDrawing(i, vEndingPointIndex + 1))
             Next
-            ' Screen points are coordinate × factor, not offset by the minimum. For example, with
-            ' x 0..10 and y 0..5: X factor 80, Y factor 160, so 80 is used. A point at (10,5) then
-            ' maps to (800, 800-400=400), plus the 50 px shift, giving (850,450). A zero span
-            ' gives an infinite factor, because Double division does not throw.
+            ' Screen points are coordinate × factor, and the drawing is then shifted by the
+            ' minimum, so negative coordinates stay on the canvas. For example, with x 0..10 and
+            ' y 0..5: X factor 80, Y factor 160, so 80 is used. A point at (10,5) then maps to
+            ' (800, 800-400=400), plus the 50 px shift, giving (850,450). A zero span gives an
+            ' infinite factor, because Double division does not throw.
             Dim vMinSideFactorX As Double = gCanvasWidth * vMaxHwRatio / (vMaxX - vMinX)
             Dim vMinSideFactorY As Double = gCanvasHeight * vMaxHwRatio / (vMaxY - vMinY)
             vMinSideFactor = Math.Min(vMinSideFactorX, vMinSideFactorY)
+            vGraphics.TranslateTransform(-vMinX * vMinSideFactor, vMinY * vMinSideFactor)
             For i As Integer = 0 To gDrawing.GetLength(0) - 2
                 Dim vStartingPoint As Point = New Point(gDrawing(i, vStartingPointIndex) * vMinSideFactor, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor)
                 Dim vEndingPoint As Point = New Point(gDrawing(i, vEndingPointIndex) * vMinSideFactor, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor)
@@ -161,6 +163,9 @@ Public Class frmDraw
                 ' once per member that uses it.
                 vGraphics.DrawString(gDrawing(i, vNodeBefore), vFont, vFontBrush, vStartingPoint + vNodeSizeMed + New Size(5, 0), vStringFormat)
                 vGraphics.DrawString(gDrawing(i, vNodeAfter), vFont, vFontBrush, vEndingPoint + vNodeSizeMed + New Size(5, 0), vStringFormat)
+            Next
+            For Each d As IDisposable In New IDisposable() {vPen, vFontBrush, vNodeBrush, vSupportBrush, vLoadPenX, vLoadPenY, vSupportPen, vFont, vStringFormat}
+                d.Dispose()
             Next
         Catch ex As Exception
             Me.Close()

@@ -648,8 +648,8 @@ Public Class frmMain
 
 
             ' Each description line is saved as its own desc line, and the reader rebuilds the
-            ' text line by line.
-            Dim lines = txtDesc.Text.Split(Chr(10))
+            ' text line by line, ending each with a line break, so the text's last one is dropped.
+            Dim lines = txtDesc.Text.TrimEnd(Chr(13), Chr(10)).Split(Chr(10))
             For Each l In lines
                 sb.AppendLine("desc," & l.Replace(vbLf, ""))
             Next
@@ -1142,6 +1142,7 @@ Public Class frmMain
     ''' an unknown tag, and blank lines, are skipped.
     ''' </summary>
     Private Sub mnuFileOpen_Click(sender As Object, e As EventArgs) Handles mnuFileOpen.Click
+        Dim sr As StreamReader = Nothing
         Try
 
             ' Open the file to read from.
@@ -1153,7 +1154,7 @@ Public Class frmMain
 
             If result = DialogResult.OK Then
 
-                Dim sr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(myOpenFileDialog.FileName)
+                sr = My.Computer.FileSystem.OpenTextFileReader(myOpenFileDialog.FileName)
 
                 ' The model is cleared only after a file is confirmed, so cancelling keeps the
                 ' current model.
@@ -1206,6 +1207,7 @@ Public Class frmMain
 
 
         Catch ex As Exception
+            If sr IsNot Nothing Then sr.Close()
             MessageBox.Show(ex.Message, "Error reading file.", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
