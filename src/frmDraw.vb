@@ -15,17 +15,12 @@ Public Class frmDraw
             Me.Height = gCanvasHeight
             Me.BackColor = Color.White
             Me.Text = "Model view, ⬛/⚫/⭕ = fixed/hinge/roller support, green ⭕ = joint load"
-            ' The last row of each grid is not counted, and the loop below reads rows 0 to Count-2
-            ' only.
-            Dim vNoNodes As Integer = Frame_Analysis.frmMain.dgvNodes.Rows.Count - 1
+            ' The last row of the members grid is not counted, and the loop below reads rows 0 to
+            ' Count-2 only.
             Dim vNoMembers As Integer = frmMain.dgvMembers.Rows.Count - 1
             Dim vMemberIndex As Integer
             Dim vStartingNodeIndex As Integer
             Dim vEndingNodeIndex As Integer
-            Dim vEndingX As Double
-            Dim vEndingY As Double
-            Dim vStartingX As Double
-            Dim vStartingY As Double
             ' This gives vNoMembers+1 rows, so the last row stays all zero. Paint leaves that row
             ' out when drawing, but still includes it in the bounds.
             ReDim gDrawing(vNoMembers, 10)
@@ -34,13 +29,11 @@ Public Class frmDraw
                 vStartingNodeIndex = frmMain.dgvMembers.Rows(i).Cells("Start Node #").Value
                 ' Every node row is scanned. If a node number repeats, the last match wins. If
                 ' none matches, the start columns stay 0.
-                For Each row As Object In Frame_Analysis.frmMain.dgvNodes.Rows
+                For Each row As Object In frmMain.dgvNodes.Rows
                     If row.cells(0).value = vStartingNodeIndex Then
-                        vStartingX = row.cells(1).value
-                        vStartingY = row.cells(2).value
                         gDrawing(i, 0) = vMemberIndex
-                        gDrawing(i, 1) = vStartingX
-                        gDrawing(i, 2) = vStartingY
+                        gDrawing(i, 1) = row.cells(1).value
+                        gDrawing(i, 2) = row.cells(2).value
                         ' The sum of node columns 3-5 selects the support marker in Paint: 0
                         ' square, 1 filled circle, 2 open circle, anything else none.
                         gDrawing(i, 5) = row.cells(3).value + row.cells(4).value + row.cells(5).value
@@ -50,12 +43,10 @@ Public Class frmDraw
                     End If
                 Next
                 vEndingNodeIndex = frmMain.dgvMembers.Rows(i).Cells("End Node #").Value
-                For Each row As Object In Frame_Analysis.frmMain.dgvNodes.Rows
+                For Each row As Object In frmMain.dgvNodes.Rows
                     If row.cells(0).value = vEndingNodeIndex Then
-                        vEndingX = row.cells(1).value
-                        vEndingY = row.cells(2).value
-                        gDrawing(i, 3) = vEndingX
-                        gDrawing(i, 4) = vEndingY
+                        gDrawing(i, 3) = row.cells(1).value
+                        gDrawing(i, 4) = row.cells(2).value
                         gDrawing(i, 6) = row.cells(3).value + row.cells(4).value + row.cells(5).value
                         If Math.Abs(row.cells(6).value) > 0 Or Math.Abs(row.cells(7).value) > 0 Or Math.Abs(row.cells(8).value) > 0 Then gDrawing(i, 8) = 1
                         gDrawing(i, 10) = row.cells(0).value
@@ -80,8 +71,7 @@ Public Class frmDraw
             Dim vFontBrush As SolidBrush = New SolidBrush(Color.Brown)
             Dim vNodeBrush As SolidBrush = New SolidBrush(Color.Tomato)
             Dim vSupportBrush As SolidBrush = New SolidBrush(Color.Navy)
-            Dim vLoadPenX As Pen = New Pen(Color.Blue, 2)
-            Dim vLoadPenY As Pen = New Pen(Color.Green, 3)
+            Dim vLoadPen As Pen = New Pen(Color.Green, 3)
             Dim vSupportPen As Pen = New Pen(Color.Navy, 2)
             Dim vMinX As Double
             Dim vMinY As Double
@@ -91,17 +81,17 @@ Public Class frmDraw
             Dim vStartingPointIndex As Integer = 1
             Dim vEndingPointIndex As Integer = 3
             Dim vID As Integer = 0
-            Dim vLocalSupport As Integer = 5
-            Dim vGlobalSupport As Integer = 6
-            Dim vJointLoadX As Integer = 7
-            Dim vJointLoadY As Integer = 8
+            Dim vStartingSupport As Integer = 5
+            Dim vEndingSupport As Integer = 6
+            Dim vStartingJointLoad As Integer = 7
+            Dim vEndingJointLoad As Integer = 8
             Dim vNodeBefore As Integer = 9
             Dim vNodeAfter As Integer = 10
             Dim vFont As Font = New Font("Arial", 10, FontStyle.Bold)
             Dim vStringFormat As StringFormat = New StringFormat(StringFormatFlags.NoWrap)
             ' Every drawn point is shifted 50 px right and 50 px down.
-            Dim vNodeSize As Integer = 50
-            Dim vNodeSizeMed As New Size(vNodeSize, vNodeSize)
+            Dim vOffset As Integer = 50
+            Dim vOffsetSize As New Size(vOffset, vOffset)
             ' The bounds start at 0, so the origin is always inside them.
             For i As Integer = 0 To gDrawing.GetLength(0) - 1
                 If (gDrawing(i, vStartingPointIndex) < vMinX) Or (gDrawing(i, vEndingPointIndex) < vMinX) Then vMinX = Math.Min(gDrawing(i, vStartingPointIndex), gDrawing(i, vEndingPointIndex))
@@ -121,50 +111,49 @@ Public Class frmDraw
             For i As Integer = 0 To gDrawing.GetLength(0) - 2
                 Dim vStartingPoint As Point = New Point(gDrawing(i, vStartingPointIndex) * vMinSideFactor, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor)
                 Dim vEndingPoint As Point = New Point(gDrawing(i, vEndingPointIndex) * vMinSideFactor, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor)
-                vGraphics.DrawLine(vPen, vStartingPoint + vNodeSizeMed, vEndingPoint + vNodeSizeMed)
+                vGraphics.DrawLine(vPen, vStartingPoint + vOffsetSize, vEndingPoint + vOffsetSize)
 
                 Dim vMidX As Double = (vStartingPoint.X + vEndingPoint.X) / 2
                 Dim vMidY As Double = (vStartingPoint.Y + vEndingPoint.Y) / 2
                 Dim MidPoint As Point = New Point(vMidX, vMidY)
 
-                vGraphics.DrawString(gDrawing(i, vID), vFont, vNodeBrush, MidPoint + vNodeSizeMed + New Size(5, 0), vStringFormat)
+                vGraphics.DrawString(gDrawing(i, vID), vFont, vNodeBrush, MidPoint + vOffsetSize + New Size(5, 0), vStringFormat)
 
-                If gDrawing(i, vLocalSupport) = 0 Then
+                If gDrawing(i, vStartingSupport) = 0 Then
                     ' Support markers are 10 px squares or circles with their top edge on the node
                     ' point, so they sit just below the node.
-                    vGraphics.FillRectangle(vSupportBrush, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
-                ElseIf gDrawing(i, vLocalSupport) = 1 Then
-                    vGraphics.FillEllipse(vSupportBrush, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
-                ElseIf gDrawing(i, vLocalSupport) = 2 Then
-                    vGraphics.DrawEllipse(vSupportPen, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
+                    vGraphics.FillRectangle(vSupportBrush, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
+                ElseIf gDrawing(i, vStartingSupport) = 1 Then
+                    vGraphics.FillEllipse(vSupportBrush, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
+                ElseIf gDrawing(i, vStartingSupport) = 2 Then
+                    vGraphics.DrawEllipse(vSupportPen, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
                 Else
                 End If
 
-                If gDrawing(i, vGlobalSupport) = 0 Then
-                    vGraphics.FillRectangle(vSupportBrush, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
-                ElseIf gDrawing(i, vGlobalSupport) = 1 Then
-                    vGraphics.FillEllipse(vSupportBrush, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
-                ElseIf gDrawing(i, vGlobalSupport) = 2 Then
-                    vGraphics.DrawEllipse(vSupportPen, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vNodeSize, 10, 10))
+                If gDrawing(i, vEndingSupport) = 0 Then
+                    vGraphics.FillRectangle(vSupportBrush, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
+                ElseIf gDrawing(i, vEndingSupport) = 1 Then
+                    vGraphics.FillEllipse(vSupportBrush, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
+                ElseIf gDrawing(i, vEndingSupport) = 2 Then
+                    vGraphics.DrawEllipse(vSupportPen, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vOffset, 10, 10))
                 Else
                 End If
 
-                ' vJointLoadX indexes column 7, the start node's load flag. Both load flags use
-                ' the green pen. The -5 in y centres the circle on the node.
-                If gDrawing(i, vJointLoadX) = 1 Then
-                    vGraphics.DrawEllipse(vLoadPenY, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vNodeSize - 5, 10, 10))
+                ' Both load flags use the green pen. The -5 in y centres the circle on the node.
+                If gDrawing(i, vStartingJointLoad) = 1 Then
+                    vGraphics.DrawEllipse(vLoadPen, New Rectangle(gDrawing(i, vStartingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vStartingPointIndex + 1) * vMinSideFactor + vOffset - 5, 10, 10))
                 End If
 
-                If gDrawing(i, vJointLoadY) = 1 Then
-                    vGraphics.DrawEllipse(vLoadPenY, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vNodeSize - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vNodeSize - 5, 10, 10))
+                If gDrawing(i, vEndingJointLoad) = 1 Then
+                    vGraphics.DrawEllipse(vLoadPen, New Rectangle(gDrawing(i, vEndingPointIndex) * vMinSideFactor + vOffset - 5, gCanvasHeight * vMaxHwRatio - gDrawing(i, vEndingPointIndex + 1) * vMinSideFactor + vOffset - 5, 10, 10))
                 End If
 
                 ' Node numbers are drawn once for each member end, so a shared node is labelled
                 ' once per member that uses it.
-                vGraphics.DrawString(gDrawing(i, vNodeBefore), vFont, vFontBrush, vStartingPoint + vNodeSizeMed + New Size(5, 0), vStringFormat)
-                vGraphics.DrawString(gDrawing(i, vNodeAfter), vFont, vFontBrush, vEndingPoint + vNodeSizeMed + New Size(5, 0), vStringFormat)
+                vGraphics.DrawString(gDrawing(i, vNodeBefore), vFont, vFontBrush, vStartingPoint + vOffsetSize + New Size(5, 0), vStringFormat)
+                vGraphics.DrawString(gDrawing(i, vNodeAfter), vFont, vFontBrush, vEndingPoint + vOffsetSize + New Size(5, 0), vStringFormat)
             Next
-            For Each d As IDisposable In New IDisposable() {vPen, vFontBrush, vNodeBrush, vSupportBrush, vLoadPenX, vLoadPenY, vSupportPen, vFont, vStringFormat}
+            For Each d As IDisposable In New IDisposable() {vPen, vFontBrush, vNodeBrush, vSupportBrush, vLoadPen, vSupportPen, vFont, vStringFormat}
                 d.Dispose()
             Next
         Catch ex As Exception
