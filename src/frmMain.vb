@@ -115,14 +115,14 @@ Public Class frmMain
     ''' grid gives 0.
     ''' </summary>
     Function GetDataGridViewMaxColumnValue(ByVal dgv As DataGridView, ByVal col As String) As Double
-        Dim maxnode As Double = 0
+        Dim maxValue As Double = 0
         For i = 0 To dgv.Rows.Count - 1
-            If dgv.Rows(i).Cells(col).Value > maxnode Then
+            If dgv.Rows(i).Cells(col).Value > maxValue Then
 
-                maxnode = dgv.Rows(i).Cells(col).Value
+                maxValue = dgv.Rows(i).Cells(col).Value
             End If
         Next
-        Return maxnode
+        Return maxValue
     End Function
 
     Sub CopyFromAboveCell(ByVal dgv As DataGridView)
@@ -276,7 +276,6 @@ Public Class frmMain
             ' ascending Node # order.
             Dim l As New List(Of Double)
             For Each r In dgvNodes.Rows
-                Dim n As Integer = r.cells(0).value
 
                 If r.cells(3).value = 1 Then
                     l.Add(r.cells(6).value)
@@ -299,8 +298,7 @@ Public Class frmMain
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
             pgbCalc.Value = 50
 
-            Dim Dis(0 To lMatrix.GetLength(0) - 1, 0 To 0) As Double
-            Dis = MatrixMultiply(kDOFInv, lMatrix)
+            Dim Dis(,) As Double = MatrixMultiply(kDOFInv, lMatrix)
 
 
             LogFile.WriteLine("DOF = " & String.Join(", ", dofs.ToArray))
@@ -322,10 +320,9 @@ Public Class frmMain
             ShowMatrix(NodalDis, "{Displacement Matrix}")
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
 
-            Dim NodalForce(0 To 2 * MaxNodes, 0 To 0) As Double
             ' This is K times the full displacement vector. At free DOFs it returns the applied
             ' loads, and at restrained DOFs it returns the support reactions.
-            NodalForce = MatrixMultiply(GlobalStiffnessMatrix, NodalDis)
+            Dim NodalForce(,) As Double = MatrixMultiply(GlobalStiffnessMatrix, NodalDis)
             ShowMatrix(NodalForce, "{Force Matrix}")
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
 
@@ -561,7 +558,7 @@ Public Class frmMain
                 Dim MemNo, NSt, NEn As Integer
                 Dim SX, SY, EX, EY As Double
                 Dim A, E, Len, Clx, Cly As Double
-                Dim dsm(,), uel(,), ux As Double
+                Dim dsm(,), uel(,), AxialForce As Double
 
                 MemNo = dgvMembers.Rows(i).Cells("Member #").Value
                 NSt = dgvMembers.Rows(i).Cells("Start Node #").Value
@@ -613,9 +610,9 @@ Public Class frmMain
                 ' horizontal member with L = 4, A = 0.01 and E = 2e8 gives A·E/L = 500000. If the
                 ' end node moves 0.001 further in +X than the start node, the row product is
                 ' -0.001, and the result is +500 kN, which is tension.
-                ux = (MatrixMultiply(dsm, uel)(0, 0)) * (A * E / Len) * -1
+                AxialForce = (MatrixMultiply(dsm, uel)(0, 0)) * (A * E / Len) * -1
 
-                myDataTable.Rows.Add(MemNo, NSt, NEn, Format(ux, "N3"))
+                myDataTable.Rows.Add(MemNo, NSt, NEn, Format(AxialForce, "N3"))
 
                 Application.DoEvents()
                 pgbCalc.Value = ((i + 1) / (dgvMembers.Rows.Count - 1)) * 100
@@ -759,10 +756,8 @@ Public Class frmMain
         txtDesc.Text = ""
         pgbCalc.Value = 0
 
-        Dim myDataView As DataView = New DataView
-        myDataView = dtOutput.DefaultView
         ' Removes the Support Reactions filter so that later results show every DOF.
-        myDataView.RowFilter = Nothing
+        dtOutput.DefaultView.RowFilter = Nothing
 
         FilePath = Nothing
         ToolStripStatusLabel1.Text = "OK"
@@ -886,7 +881,6 @@ Public Class frmMain
 
             Dim l As New List(Of Double)
             For Each r In dgvNodes.Rows
-                Dim n As Integer = r.cells(0).value
 
                 If r.cells(3).value = 1 Then
                     l.Add(r.cells(6).value)
@@ -909,10 +903,9 @@ Public Class frmMain
 
             ShowMatrix(lMatrix, "Load matrix")
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
-            Dim Dis(0 To lMatrix.GetLength(0) - 1, 0 To 0) As Double
 
             ' Solves kDOF·Dis = loads directly, where the truss solver multiplies by an inverse.
-            Dis = SolveLinearEquations(kDOF, lMatrix)
+            Dim Dis(,) As Double = SolveLinearEquations(kDOF, lMatrix)
 
             LogFile.WriteLine("DOF = " & String.Join(", ", dofs.ToArray))
 
@@ -933,9 +926,7 @@ Public Class frmMain
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
 
 
-            Dim NodalForce(0 To 3 * MaxNodes, 0 To 0) As Double
-
-            NodalForce = MatrixMultiply(GlobalStiffnessMatrix, NodalDis)
+            Dim NodalForce(,) As Double = MatrixMultiply(GlobalStiffnessMatrix, NodalDis)
             ShowMatrix(NodalForce, "{Force Matrix}")
             LogFile.WriteLine("Elapsed time:" & (Now - t1).ToString)
 
@@ -1356,7 +1347,7 @@ Public Class frmMain
             '[1]           [2]                [3]            [4]          [5]          [6]                [7]            '[8]          [9]
             '1 \t 3.448275862068966 \t 0.3494809664801955 \t 1 \t 1 \t 1 \t 25.86206896551724 \t 2.620207248601466 \t 0
             For Each r As String In result.Split(vbNewLine)
-                If r.Trim.ToString <> "" Then ' Last '\n' occurrence could create an empty row
+                If r.Trim <> "" Then ' Last '\n' occurrence could create an empty row
                     Dim s() As String = r.Split(vbTab)
                     ' Tab-separated fields fill the node columns in table order.
                     dtNodes.Rows.Add(s)
@@ -1379,7 +1370,7 @@ Public Class frmMain
             '[1]           [2]                [3]            [4]          [5]          [6]                [7]            '[8]          [9]
             '1 \t 3.448275862068966 \t 0.3494809664801955 \t 1 \t 1 \t 1 \t 25.86206896551724 \t 2.620207248601466 \t 0
             For Each r As String In result.Split(vbNewLine)
-                If r.Trim.ToString <> "" Then ' Last '\n' occurrence could create an empty row
+                If r.Trim <> "" Then ' Last '\n' occurrence could create an empty row
                     Dim s() As String = r.Split(vbTab)
                     dtMembers.Rows.Add(s)
                 End If
@@ -1414,22 +1405,22 @@ Public Class frmMain
             ' The input is split on commas and only field 3 is used as the filter, so the filter
             ' cannot contain a comma. Fewer than four fields throws, and the error is reported
             ' below.
-            Dim guide() As [String] = ans.Split(",")
-            Dim gridname As String = guide(0)
-            Dim colname As String = guide(1)
-            Dim valupdate As String = guide(2)
-            Dim [where] As String = guide(3)
+            Dim fields() As String = ans.Split(",")
+            Dim gridname As String = fields(0)
+            Dim colname As String = fields(1)
+            Dim valupdate As String = fields(2)
+            Dim where As String = fields(3)
 
             If gridname = "m" Then
                 ' The filter uses DataTable.Select syntax, and an empty filter selects every row.
-                Dim drs() As DataRow = dtMembers.[Select]([where])
+                Dim drs() As DataRow = dtMembers.Select(where)
                 For Each d As DataRow In drs
                     d(colname) = valupdate
                 Next
                 dtMembers.AcceptChanges()
 
             ElseIf gridname = "n" Then
-                Dim drs() As DataRow = dtNodes.[Select]([where])
+                Dim drs() As DataRow = dtNodes.Select(where)
                 For Each d As DataRow In drs
                     d(colname) = valupdate
                 Next
